@@ -1416,7 +1416,7 @@ L1:
         '閏年の場合はTRUEを返す
         If intYear Mod 4 = 0 Then
             If intYear Mod 100 = 0 Then
-                If intYear Mod 2000 = 0 Then
+                If intYear Mod 400 = 0 Then
                     Return True
                 Else
                     Return False

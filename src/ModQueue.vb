@@ -164,3 +164,71 @@ Module ModQueueMDD
 
 
 End Module
+
+Module ModQueueDisp
+  ''' <summary>
+  ''' Every frame received from the unit waits here until frmMain.tmrDisp shows it in the list.
+  ''' Exceeding this count, not reaching it, triggers the clear.
+  ''' </summary>
+  Private Const C_MAX_DISP_QUEUE As Integer = 100
+  Dim Loc_QueueDisp As New Queue(Of String)
+
+  '------------------------------------------------------------------------
+  '	関数名	: DoSetQueueDisp_CheckMax(ByVal sMsg As String)
+  '------------------------------------------------------------------------
+  Public Sub DoSetQueueDisp_CheckMax(ByVal sMsg As String)
+    If DoRetQueueCntDisp() > C_MAX_DISP_QUEUE Then
+      Call DoClearQueueDisp()
+    End If
+    Call DoSetQueueDisp(sMsg)
+
+  End Sub
+
+  '------------------------------------------------------------------------
+  '	関数名	: DoSetQueueDisp(ByVal sMsg As String)
+  '------------------------------------------------------------------------
+  Public Sub DoSetQueueDisp(ByVal sMsg As String)
+    Try
+      Loc_QueueDisp.Enqueue(sMsg)
+    Catch ex As Exception
+    End Try
+  End Sub
+
+  '------------------------------------------------------------------------
+  '	関数名	: Function DoRetQueueCntDisp() As Integer
+  '------------------------------------------------------------------------
+  Public Function DoRetQueueCntDisp() As Integer
+    Return (Loc_QueueDisp.Count)
+  End Function
+
+  '------------------------------------------------------------------------
+  '	関数名	: DoGetQueueDisp() As String
+  '	機能	: 表示 Queue の 受け取り
+  '------------------------------------------------------------------------
+  Public Function DoGetQueueDisp() As String
+
+    Dim sRetVal As String
+    Try
+      If DoRetQueueCntDisp() < 1 Then
+        sRetVal = ""
+      Else
+        sRetVal = Loc_QueueDisp.Dequeue
+      End If
+    Catch ex As Exception
+      sRetVal = ""
+    End Try
+    Return sRetVal
+
+  End Function
+
+  '------------------------------------------------------------------------
+  '	関数名	: DoClearQueueDisp()
+  '------------------------------------------------------------------------
+  Public Sub DoClearQueueDisp()
+    Do While DoRetQueueCntDisp() > 0
+      Loc_QueueDisp.Clear()
+      Application.DoEvents()
+    Loop
+  End Sub
+
+End Module

@@ -26,3 +26,21 @@ Public Structure T_MediaFlag
 End Structure
 
 #End Region
+
+Module ModVariables
+
+  ''' <summary>
+  ''' The application folder. frmMain sets it when it loads; ModVelmeLinProtocol finds
+  ''' PROTOCOL.INI there.
+  ''' </summary>
+  Public G_MyPath As String = ""
+  ''' <summary>
+  ''' Above 0, the protocol analysis writes its debug lines to the log.
+  ''' </summary>
+  Public G_Debug As Integer = 0
+  ''' <summary>
+  ''' The highest child-unit channel number, within the arrays sized by GC_ALLCH_MAX.
+  ''' </summary>
+  Public G_NumKOKI As Integer = GC_ALLCH_MAX
+
+End Module

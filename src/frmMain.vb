@@ -18,7 +18,6 @@ Public Class frmMain
 
     'TCPかRS232Cかを設定する　TCPの場合オープン側(客)
     Public GC_TCP As Boolean = True
-    Private G_MyPath As String
 
     '旧コード　まだ
     Dim Loc_FirstTime As Long
@@ -159,7 +158,12 @@ Public Class frmMain
     End Sub
 
     Private Sub btnSIMULATION_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSIMULATION.Click
-
+        ' Starts the responder on port 50000; pressed again, stops it.
+        If (Loc_TcpListenerOpenFlag1 = 0) Then
+            TCPListen_Open1()
+        Else
+            TCPListen_Close1()
+        End If
     End Sub
 
 
@@ -687,6 +691,8 @@ Public Class frmMain
         Dim i As Integer
         Dim IntRes As Integer
 
+        ' With no client yet, this tick lets the handler look for a waiting one.
+        If (txtEventTCPListen.Text = "") Then txtEventTCPListen_TextChanged(sender, e)
         If (txtEventTCPListen.Text = "") Then Return
         If (txtEventTCPListen.Text <> C_EVENT1) Then
             txtEventTCPListen.Text = ""
@@ -779,9 +785,9 @@ Public Class frmMain
         Dim objReader As System.IO.StreamReader
         Dim strIniFile As String
         Dim strLine As String
-        ' The file is looked up in the folder returned by KSPGetCurrentMyApp and read with the
-        ' system default encoding. Each line, empty ones included, is sent framed by STX and ETX.
-        strIniFile = KSPGetCurrentMyApp() & "\" & sFile
+        ' The file is looked up in the application folder and read with the system default
+        ' encoding. Each line, empty ones included, is sent framed by STX and ETX.
+        strIniFile = KSPMyAppDir() & "\" & sFile
 
         objReader = New System.IO.StreamReader(strIniFile, System.Text.Encoding.Default)
         Do While (objReader.Peek() >= 0)
