@@ -405,8 +405,8 @@ Friend Module KSPBAS1
 
     ''' <summary>
     ''' Splits at the last "." and then the last "\". For example, "C:\dir\name.txt" gives oPath
-    ''' "C:\dir", oFile "name" and oExt "txt". With no backslash, the last ":" is the split point
-    ''' instead. All three outputs are reset to "" first.
+    ''' "C:\dir", oFile "name" and oExt "txt". A "." before the last "\" is no extension. With no
+    ''' backslash, the last ":" is the split point instead. All three outputs are reset to "" first.
     ''' </summary>
     Public Sub KSPDoSplitFileName(ByVal istrFullPath As String, ByRef oPath As String, ByRef oFile As String, ByRef oExt As String)
         Dim w_Str As String
@@ -415,7 +415,7 @@ Friend Module KSPBAS1
         oFile = ""
         oExt = ""
         w_point = InStrRev(istrFullPath, ".", -1, CompareMethod.Binary)
-        If w_point > 0 Then
+        If w_point > InStrRev(istrFullPath, "\", -1, CompareMethod.Binary) Then
             If w_point = istrFullPath.Length Then
                 oExt = ""
                 If istrFullPath.Length = 1 Then
@@ -964,7 +964,7 @@ Friend Module KSPBAS1
     Public Function KSPFileCreate(ByVal sFullPath As String) As Integer
         Dim iRet As Integer = 0
         Try
-            System.IO.File.Create(sFullPath)
+            System.IO.File.Create(sFullPath).Close()
         Catch ex As Exception
             iRet = -1
         End Try

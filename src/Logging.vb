@@ -8,8 +8,8 @@ Module Logging
         Mainlog = 1
         ErrLog = 2
         ComLog = 3
-        EventLog = 4
-        DebugLog = 5
+        DebugLog = 4
+        EventLog = 5
     End Enum
 
     Private Structure T_AdmLogs
@@ -457,7 +457,7 @@ err1:
             GoTo exJmp
         End If
         If Unit = "G" Then
-            KSPUnitToNum = 1024 * 1024 * 1023
+            KSPUnitToNum = 1024 * 1024 * 1024
             GoTo exJmp
         End If
 exJmp:
@@ -483,14 +483,14 @@ exJmp:
     Public Function DoGetEventLogFName() As String
         Dim EventLogFName As String = ""
         Dim eidx As Integer
-        ' An empty string is returned when slot 4 has no FileName.
+        ' An empty string is returned when slot 5 has no FileName.
         Const C_MyID As Integer = GT_wLog.EventLog
 
         eidx = C_MyID
         If AdmLogs(eidx).FileName = "" Then
             Return EventLogFName
         End If
-        EventLogFName = My.Application.Info.DirectoryPath & "\" & AdmLogs(eidx).FileName & "-" & AdmLogs(eidx).NowGeneration & ".log"
+        EventLogFName = My.Application.Info.DirectoryPath & "\" & Loc_MyName & "_" & AdmLogs(eidx).FileName & "-" & AdmLogs(eidx).NowGeneration & ".log"
         Return EventLogFName
     End Function
 

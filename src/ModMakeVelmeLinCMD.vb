@@ -238,7 +238,7 @@ Module ModMakeVelmeLinCMD
         Dim sCMD As String
         Dim intyy As Integer
 
-        dtCur = Today
+        dtCur = Now
         intyy = dtCur.Year - 2000
         ' .NET numbers the week from Sunday = 0. This shift makes Monday 0 and Sunday 6, so
         ' Wednesday (3) is sent as 2.
@@ -247,15 +247,15 @@ Module ModMakeVelmeLinCMD
             iDayOfWeek = 7
         End If
         iDayOfWeek = iDayOfWeek - 1
-        ' Date and time come from separate reads of Today and TimeOfDay. The result is "JGOY" plus
+        ' Date and time come from one read of Now. The result is "JGOY" plus
         ' 13 digits. For example, Wednesday 2025-03-05 at 14:07:09 gives "JGOY2503051407092".
         sCMD = "JGOY" _
                & intyy.ToString("00") _
                & dtCur.Month.ToString("00") _
                & dtCur.Day.ToString("00") _
-               & TimeOfDay.Hour.ToString("00") _
-               & TimeOfDay.Minute.ToString("00") _
-               & TimeOfDay.Second.ToString("00") _
+               & dtCur.Hour.ToString("00") _
+               & dtCur.Minute.ToString("00") _
+               & dtCur.Second.ToString("00") _
                & iDayOfWeek.ToString("0")
         DoMakeCMD_JGOY = sCMD
     End Function

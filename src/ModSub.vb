@@ -694,7 +694,7 @@ Err_Header:
             lRes = 1
         End If
 
-        lRet = 1
+        lRet = lRes
 
 Exit_Header:
         DoCheckZanryo12 = lRet
@@ -812,7 +812,10 @@ Exit_Header:
         Exit Function
 
 Err_Header:
-        ' Failures here are not logged, and the function returns "".
+        ' Failures are logged, and the function returns "".
+        G_MyFunction = System.Reflection.MethodInfo.GetCurrentMethod.Name
+        G_MyClass = ""
+        KSPWrite_Logging(G_MyLOGLevelNow, 2, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
         Resume Exit_Header
 
     End Function
@@ -866,16 +869,16 @@ Err_Header:
     Function JpnFormat(ByVal tday As Date) As String
         Dim jpCul As New CultureInfo("ja-JP")
         ' With JapaneseCalendar, "yy" is the year within the era, not the Gregorian year. The
-        ' leading "H" is literal text.
+        ' leading letter is the era's: M, T, S, H or R.
         jpCul.DateTimeFormat.Calendar = New JapaneseCalendar()
-        Return ("H" & tday.ToString("yy/MM/dd", jpCul))
+        Return (Mid("MTSHR", jpCul.DateTimeFormat.Calendar.GetEra(tday), 1) & tday.ToString("yy/MM/dd", jpCul))
     End Function
 
     ' ファイル名用
     Function JpnFormat2(ByVal tday As Date) As String
         Dim jpCul As New CultureInfo("ja-JP")
         jpCul.DateTimeFormat.Calendar = New JapaneseCalendar()
-        Return ("H" & tday.ToString("yy年MM月dd日", jpCul))
+        Return (Mid("MTSHR", jpCul.DateTimeFormat.Calendar.GetEra(tday), 1) & tday.ToString("yy年MM月dd日", jpCul))
     End Function
 
 End Module

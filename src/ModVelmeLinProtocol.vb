@@ -426,7 +426,7 @@ Module ModVelmeLinProtocol
                 G_RS232CParity = System.IO.Ports.Parity.Even
         End Select
         ' Values of 3 or more give OnePointFive.
-        Select Case CInt(Val(KSPDoGetIniString(partName, "STOPBITS", "0", sFileName)))
+        Select Case CInt(Val(KSPDoGetIniString(partName, "STOPBITS", CInt(G_RS232CStopBits).ToString(), sFileName)))
             Case 0
                 G_RS232CStopBits = System.IO.Ports.StopBits.None
             Case 1
@@ -481,7 +481,7 @@ Module ModVelmeLinProtocol
                 G_ProtocolResult.DoClearAnalyzePhaseNo()
                 G_ProtocolResult.DoClearVelmeLinTimeOut()
 
-                Dim strHead1 As String = G_RxData.Substring(0, 1)
+                Dim strHead1 As String = Left(G_RxData, 1)
                 Select Case strHead1
                     Case "A"
                         ret = DoAnalyzeRcv1Proc_A()
@@ -710,9 +710,9 @@ Module ModVelmeLinProtocol
     Private Function DoAnalyzeRcv1Proc_RLn() As Integer
         Dim nRet As Integer = -1
         Dim strTmp As String
-        ' Only 19-character frames pass here. Each branch then copies from index 2, so the "RL"
-        ' prefix is dropped and the digit is kept.
-        If G_RxData.Length <> 19 Then Return nRet
+        ' Only 15- and 19-character frames pass here. Each branch then copies from index 2, so the
+        ' "RL" prefix is dropped and the digit is kept.
+        If G_RxData.Length <> 19 And G_RxData.Length <> 15 Then Return nRet
         If G_RxData.Substring(0, 3) = "RL1" Then
             If G_RxData.Length <> 15 Then Return nRet
             G_ProtocolResult.DoSetMDCount()
@@ -1347,8 +1347,8 @@ Module ModVelmeLinProtocol
                 DoDMDispDataInit()
             End If
             ' The count goes up before storing, so index 0 is never filled and the first sample
-            ' goes to index 1.
-            G_DMDataCount += 1
+            ' goes to index 1. Once the buffer is full, each new sample replaces the last one.
+            If G_DMDataCount < G_DMDataMax Then G_DMDataCount += 1
             G_DMData(G_DMDataCount) = T
         Catch ex As Exception
             KSPWrite_Logging(G_MyLOGLevelNow, 2, "ERR:ModVelmeLinProtocol.DoSetDMData_ForGraphDisp:" & ex.Message)

@@ -180,7 +180,7 @@ Module VelmeLin
                 ElseIf (d1 = "D") Then
                     ' Values are in tenths. For example, Total_Pwr 1234 and DMPW 20 give (1234 +
                     ' 10) / 10 = 124.4.
-                    Label2_Caption = Format(Str((Total_Pwr + DMPW / 2) / 10), "#####0.0") + "_kwh"
+                    Label2_Caption = Format((Total_Pwr + DMPW / 2) / 10, "#####0.0") + "_kwh"
                     StatusBar1_Panels_6 = "通信中"
                     If (strLan_Mode = "ON ") Then
 
@@ -206,14 +206,14 @@ Module VelmeLin
                     '=====
                     Nokori_Mn = 0
                     Nokori_Sc = 0
-                    DMPW = Val(strDmn_Dat)
+                    DMPW = Val(strDmnd_Data)
                     Total_Pwr = Val(strTotal_Pwr)
                     Yosk_Dmn = Val(strYosk_Dmn)
                     Max_Dmn = Val(strMAX_DMN)
                     ' For example, "00012345" gives 1234.5_kwh.
-                    Label2_Caption = Format(Str((Total_Pwr / 10)), "#####0.0") + "_kwh"
-                    Label4_Caption = Format(Str((Max_Dmn / 10)), "###0.0") + "_kw"
-                    Label15_Caption = Format(Str((Val(strDay_Save) / 10)), "###0.0") + "_kw"
+                    Label2_Caption = Format(Total_Pwr / 10, "#####0.0") + "_kwh"
+                    Label4_Caption = Format(Max_Dmn / 10, "###0.0") + "_kw"
+                    Label15_Caption = Format(Val(strDay_Save) / 10, "###0.0") + "_kw"
                     ' A new demand period starts with its full 30 minutes.
                     StatusBar1_Panels_5 = "残時間 : 30分00秒"
                     Label17_Caption = "0.0_kw"

@@ -200,6 +200,7 @@ Public Class frmMain
             Me.tmrAuto.Enabled = True
 
         End If
+        Me.BtnAutoGTDM.Enabled = True
 
     End Sub
 
@@ -230,7 +231,7 @@ Public Class frmMain
         'TCPかコンペイがnかを選ぶ
         Me.cmbTCPSelect.Enabled = True
         If (Me.cmbTCPSelect.SelectedIndex = 0) Then
-
+            DoTCPClose()
         Else
             DoRSClose()
         End If
@@ -662,6 +663,7 @@ Public Class frmMain
         Me.BtnAutoGTDM.Enabled = False
         Loc_TMRAUTO_Cnt = 0
         Me.btnGTDM.PerformClick()
+        Me.BtnAutoGTDM.Enabled = True
 
     End Sub
 
@@ -1037,9 +1039,10 @@ Public Class frmMain
         Dim i As Integer
         For i = 0 To readData.Length - 1
 
-            ' Loc_lByte holds one byte and is cleared at once. Each received byte is therefore
-            ' converted and passed to Rcv1Proc as its own string.
+            ' A Shift-JIS lead byte waits in Loc_lByte for its trail byte, so a double-byte
+            ' character is converted whole. Every other byte is passed to Rcv1Proc on its own.
             Loc_lByte.Add(readData(i))
+            If (Loc_lByte.Count = 1) And ((readData(i) >= &H81 And readData(i) <= &H9F) Or (readData(i) >= &HE0 And readData(i) <= &HFC)) Then Continue For
 
             Dim readData2(Loc_lByte.Count - 1) As Byte
             Dim k As Integer
@@ -1065,9 +1068,9 @@ Public Class frmMain
     Private Sub DoRSOpen()
 
         G_ConnectRS232C_Port = Me.txtComm.Text
-        G_RS232CBaudRate = CInt(Me.txtBaudRate.Text)
 
         Try
+            G_RS232CBaudRate = CInt(Me.txtBaudRate.Text)
             SerialPort1.PortName = G_ConnectRS232C_Port
             SerialPort1.BaudRate = G_RS232CBaudRate
             SerialPort1.DataBits = G_RS232CDataBits
@@ -1184,9 +1187,9 @@ Public Class frmMain
                 If (objNetStream.DataAvailable = True) Then
 
                     RetCnt = objNetStream.Read(byteData, 0, byteData.Length)
-                    ' byteData is reused between reads, so bytes past RetCnt can be left over from
-                    ' an earlier read. The Substring keeps only the first RetCnt characters.
-                    strRetData = strRetData & System.Text.Encoding.Default.GetString(byteData).Substring(0, RetCnt)
+                    ' byteData is reused between reads, so only the RetCnt bytes just read are
+                    ' decoded.
+                    strRetData = strRetData & System.Text.Encoding.Default.GetString(byteData, 0, RetCnt)
 
                 Else
                     '/*読み込めるべきデータなし*/

@@ -135,6 +135,10 @@ Public Class FormJobTests
             f.BtnAutoGTDM.PerformClick()
             Assert.False(PumpUntil(Function() peer.Text() <> "", 55000))
             Assert.True(PumpUntil(Function() peer.Text() = STX & "GTDM" & ETX, 10000))
+            ' A second press stops it.
+            Assert.True(PumpUntil(Function() f.BtnAutoGTDM.Enabled, 5000))
+            f.BtnAutoGTDM.PerformClick()
+            Assert.False(f.tmrAuto.Enabled)
             f.Close()
         End Using
     End Sub
@@ -144,6 +148,12 @@ Public Class FormJobTests
         Using f As PrireZo.frmMain = OpenForm()
             f.cmbTCPSelect.SelectedIndex = 1
             f.txtComm.Text = "/dev/ttyPrireZoNone"
+            ' A baud rate that is no number is shown as well.
+            f.txtBaudRate.Text = ""
+            f.btnConnect.PerformClick()
+            Assert.StartsWith("DoRSOpen:", ListLines(f).Last())
+            f.btnDisConnect.PerformClick()
+            f.txtBaudRate.Text = "38400"
             f.btnConnect.PerformClick()
             Assert.False(f.cmbTCPSelect.Enabled)
             Assert.Contains(ListLines(f), Function(s) s.StartsWith("DoRSOpen:"))

@@ -39,6 +39,17 @@ Public Class ReceiveAndLogTests
     End Sub
 
     <Fact>
+    Public Sub Rcv1Proc_AddsHalfTheSFramesDemandToTheDCaption()
+        VelmeLin.Rxmode_1 = 0
+        ' Demand 000200 from column 8, total 00012340 from column 24.
+        Receive(STX & "S000000" & "000200" & "2612151015" & "00012340" & "000300" & "000100" & "00001000" & ETX)
+        Receive(STX & "D" & ETX)
+        DoClearQueueDisp()
+        Dim caption As Reflection.FieldInfo = GetType(VelmeLin).GetField("Label2_Caption", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Assert.Equal("1244.0_kwh", caption.GetValue(Nothing))
+    End Sub
+
+    <Fact>
     Public Sub DisplayQueue_ClearsWhenOverItsLimit()
         DoClearQueueDisp()
         For i As Integer = 1 To 101
@@ -92,6 +103,17 @@ Public Class ReceiveAndLogTests
             File.Delete(sIni)
             KSPLoggingInit()
         End Try
+
+        ' The default ini: the event log is Log5, and its name is the file its writers use.
+        KSPWrite_Logging(G_MyLOGLevelNow, 5, "event")
+        Assert.EndsWith("_EventLog-1.log", DoGetEventLogFName())
+        Assert.EndsWith(" event", File.ReadAllLines(DoGetEventLogFName()).Last())
+
+        ' An error log that does not exist yet is created and written.
+        Dim sErrLog As String = Path.Combine(AppDir(), "_ErrLog-1.log")
+        File.Delete(sErrLog)
+        KSPWrite_Err_Log("DoTest", 10061, 3)
+        Assert.EndsWith(";DoTest;ErrNumber=10061;;SockState=3", File.ReadAllLines(sErrLog).Last())
     End Sub
 
     Private Function Feed(ByVal bytes As Byte()) As List(Of Integer)
