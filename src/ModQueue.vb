@@ -178,16 +178,9 @@ Module ModQueueDisp
   '------------------------------------------------------------------------
   Public Sub DoSetQueueDisp_CheckMax(ByVal sMsg As String)
     If DoRetQueueCntDisp() > C_MAX_DISP_QUEUE Then
-      Call DoClearQueueDisp()
+      Loc_QueueDisp.Clear()
     End If
-    Call DoSetQueueDisp(sMsg)
-
-  End Sub
-
-  '------------------------------------------------------------------------
-  '	関数名	: DoSetQueueDisp(ByVal sMsg As String)
-  '------------------------------------------------------------------------
-  Public Sub DoSetQueueDisp(ByVal sMsg As String)
+    ' As in the queues above, an exception from Enqueue loses only this message.
     Try
       Loc_QueueDisp.Enqueue(sMsg)
     Catch ex As Exception
@@ -206,29 +199,11 @@ Module ModQueueDisp
   '	機能	: 表示 Queue の 受け取り
   '------------------------------------------------------------------------
   Public Function DoGetQueueDisp() As String
-
-    Dim sRetVal As String
     Try
-      If DoRetQueueCntDisp() < 1 Then
-        sRetVal = ""
-      Else
-        sRetVal = Loc_QueueDisp.Dequeue
-      End If
+      If DoRetQueueCntDisp() > 0 Then Return Loc_QueueDisp.Dequeue
     Catch ex As Exception
-      sRetVal = ""
     End Try
-    Return sRetVal
-
+    Return ""
   End Function
-
-  '------------------------------------------------------------------------
-  '	関数名	: DoClearQueueDisp()
-  '------------------------------------------------------------------------
-  Public Sub DoClearQueueDisp()
-    Do While DoRetQueueCntDisp() > 0
-      Loc_QueueDisp.Clear()
-      Application.DoEvents()
-    Loop
-  End Sub
 
 End Module

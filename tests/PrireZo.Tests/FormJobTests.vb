@@ -156,7 +156,7 @@ Public Class FormJobTests
             f.txtBaudRate.Text = "38400"
             f.btnConnect.PerformClick()
             Assert.False(f.cmbTCPSelect.Enabled)
-            Assert.Contains(ListLines(f), Function(s) s.StartsWith("DoRSOpen:"))
+            Assert.Equal(2, ListLines(f).FindAll(Function(s) s.StartsWith("DoRSOpen:")).Count)
             f.btnGTDM.PerformClick()
             Assert.Contains(ListLines(f), Function(s) s.StartsWith("DoSendRS232C:"))
             f.btnDisConnect.PerformClick()

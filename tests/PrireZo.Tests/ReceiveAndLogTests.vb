@@ -24,7 +24,7 @@ Public Class ReceiveAndLogTests
     <Fact>
     Public Sub Rcv1Proc_QueuesWholeFramesOnly()
         VelmeLin.Rxmode_1 = 0
-        DoClearQueueDisp()
+        Drain()
         Receive("x" & STX & "AK" & ETX)
         Assert.Equal(New List(Of String) From {"AK"}, Drain())
 
@@ -44,14 +44,14 @@ Public Class ReceiveAndLogTests
         ' Demand 000200 from column 8, total 00012340 from column 24.
         Receive(STX & "S000000" & "000200" & "2612151015" & "00012340" & "000300" & "000100" & "00001000" & ETX)
         Receive(STX & "D" & ETX)
-        DoClearQueueDisp()
+        Drain()
         Dim caption As Reflection.FieldInfo = GetType(VelmeLin).GetField("Label2_Caption", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
         Assert.Equal("1244.0_kwh", caption.GetValue(Nothing))
     End Sub
 
     <Fact>
     Public Sub DisplayQueue_ClearsWhenOverItsLimit()
-        DoClearQueueDisp()
+        Drain()
         For i As Integer = 1 To 101
             DoSetQueueDisp_CheckMax(i.ToString())
         Next
