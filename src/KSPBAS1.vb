@@ -926,7 +926,7 @@ Friend Module KSPBAS1
             System.IO.File.Copy(srcFullPath, desFullPath, True)
         Catch ex As Exception
             iRet = -1
-            Logging.KSPWrite_Logging(Logging.G_MyLOGLevelNow, 2, "ERR:ModFileCopy.DoFileCopy1File:" & ex.Message)
+            Logging.KSPWrite_Logging(Logging.G_MyLOGLevelNow, GT_wLog.ErrLog, "ERR:ModFileCopy.DoFileCopy1File:" & ex.Message)
 
         End Try
         Return iRet

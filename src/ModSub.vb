@@ -131,7 +131,7 @@ Exit_Header:
 Err_Header:
         G_MyFunction = System.Reflection.MethodInfo.GetCurrentMethod.Name
         G_MyClass = ""
-        KSPWrite_Logging(G_MyLOGLevelNow, 2, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
+        KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
         Resume Exit_Header
     End Function
 
@@ -158,7 +158,7 @@ Exit_Header:
 Err_Header:
         G_MyFunction = System.Reflection.MethodInfo.GetCurrentMethod.Name
         G_MyClass = ""
-        KSPWrite_Logging(G_MyLOGLevelNow, 2, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
+        KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
         Resume Exit_Header
 
     End Function
@@ -217,7 +217,7 @@ Exit_Header:
 Err_Header:
         G_MyFunction = System.Reflection.MethodInfo.GetCurrentMethod.Name
         G_MyClass = ""
-        KSPWrite_Logging(G_MyLOGLevelNow, 2, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
+        KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
         Resume Exit_Header
     End Function
 
@@ -245,7 +245,7 @@ Exit_Header:
 Err_Header:
         G_MyFunction = System.Reflection.MethodInfo.GetCurrentMethod.Name
         G_MyClass = ""
-        KSPWrite_Logging(G_MyLOGLevelNow, 2, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
+        KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
         Resume Exit_Header
     End Function
 
@@ -271,7 +271,7 @@ Exit_Header:
 Err_Header:
         G_MyFunction = System.Reflection.MethodInfo.GetCurrentMethod.Name
         G_MyClass = ""
-        KSPWrite_Logging(G_MyLOGLevelNow, 2, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
+        KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
         Resume Exit_Header
     End Function
 
@@ -300,7 +300,7 @@ Exit_Header:
 Err_Header:
         G_MyFunction = System.Reflection.MethodInfo.GetCurrentMethod.Name
         G_MyClass = ""
-        KSPWrite_Logging(G_MyLOGLevelNow, 2, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
+        KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
         Resume Exit_Header
     End Function
 
@@ -324,7 +324,7 @@ Exit_Header:
 Err_Header:
         G_MyFunction = System.Reflection.MethodInfo.GetCurrentMethod.Name
         G_MyClass = ""
-        KSPWrite_Logging(G_MyLOGLevelNow, 2, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
+        KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
         Resume Exit_Header
     End Function
 
@@ -347,7 +347,7 @@ Exit_Header:
 Err_Header:
         G_MyFunction = System.Reflection.MethodInfo.GetCurrentMethod.Name
         G_MyClass = ""
-        KSPWrite_Logging(G_MyLOGLevelNow, 2, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
+        KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
         Resume Exit_Header
     End Sub
 
@@ -364,7 +364,7 @@ Exit_Header:
 Err_Header:
         G_MyFunction = System.Reflection.MethodInfo.GetCurrentMethod.Name
         G_MyClass = ""
-        KSPWrite_Logging(G_MyLOGLevelNow, 2, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
+        KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
         Resume Exit_Header
 
     End Sub
@@ -389,7 +389,7 @@ Exit_Header:
 Err_Header:
         G_MyFunction = System.Reflection.MethodInfo.GetCurrentMethod.Name
         G_MyClass = ""
-        KSPWrite_Logging(G_MyLOGLevelNow, 2, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
+        KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
         Resume Exit_Header
 
     End Sub
@@ -424,7 +424,7 @@ Exit_Header:
 Err_Header:
         G_MyFunction = System.Reflection.MethodInfo.GetCurrentMethod.Name
         G_MyClass = ""
-        KSPWrite_Logging(G_MyLOGLevelNow, 2, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
+        KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
         Resume Exit_Header
 
     End Sub
@@ -475,7 +475,7 @@ Exit_Header:
 Err_Header:
         G_MyFunction = System.Reflection.MethodInfo.GetCurrentMethod.Name
         G_MyClass = ""
-        KSPWrite_Logging(G_MyLOGLevelNow, 2, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
+        KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
         Resume Exit_Header
     End Sub
 
@@ -517,7 +517,7 @@ Exit_Header:
 Err_Header:
         G_MyFunction = System.Reflection.MethodInfo.GetCurrentMethod.Name
         G_MyClass = ""
-        KSPWrite_Logging(G_MyLOGLevelNow, 2, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
+        KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
 
         Resume Exit_Header
         Exit Function
@@ -544,7 +544,7 @@ Exit_Header:
 Err_Header:
         G_MyFunction = System.Reflection.MethodInfo.GetCurrentMethod.Name
         G_MyClass = ""
-        KSPWrite_Logging(G_MyLOGLevelNow, 2, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
+        KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
         Resume Exit_Header
     End Function
 
@@ -567,7 +567,7 @@ Exit_Header:
 Err_Header:
         G_MyFunction = System.Reflection.MethodInfo.GetCurrentMethod.Name
         G_MyClass = ""
-        KSPWrite_Logging(G_MyLOGLevelNow, 2, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
+        KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
         Resume Exit_Header
     End Function
 
@@ -591,7 +591,7 @@ Exit_Header:
 Err_Header:
         G_MyFunction = System.Reflection.MethodInfo.GetCurrentMethod.Name
         G_MyClass = ""
-        KSPWrite_Logging(G_MyLOGLevelNow, 2, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
+        KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
 
         Resume Exit_Header
         Exit Function
@@ -616,7 +616,7 @@ Exit_Header:
 Err_Header:
         G_MyFunction = System.Reflection.MethodInfo.GetCurrentMethod.Name
         G_MyClass = ""
-        KSPWrite_Logging(G_MyLOGLevelNow, 2, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
+        KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
         Resume Exit_Header
         Exit Function
     End Function
@@ -640,7 +640,7 @@ Exit_Header:
 Err_Header:
         G_MyFunction = System.Reflection.MethodInfo.GetCurrentMethod.Name
         G_MyClass = ""
-        KSPWrite_Logging(G_MyLOGLevelNow, 2, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
+        KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
         Resume Exit_Header
         Exit Function
     End Function
@@ -665,7 +665,7 @@ Exit_Header:
 Err_Header:
         G_MyFunction = System.Reflection.MethodInfo.GetCurrentMethod.Name
         G_MyClass = ""
-        KSPWrite_Logging(G_MyLOGLevelNow, 2, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
+        KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
         Resume Exit_Header
 
     End Sub
@@ -740,7 +740,7 @@ Exit_Header:
 Err_Header:
         G_MyFunction = System.Reflection.MethodInfo.GetCurrentMethod.Name
         G_MyClass = ""
-        KSPWrite_Logging(G_MyLOGLevelNow, 2, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
+        KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
         Resume Exit_Header
 
     End Function
@@ -815,7 +815,7 @@ Err_Header:
         ' Failures are logged, and the function returns "".
         G_MyFunction = System.Reflection.MethodInfo.GetCurrentMethod.Name
         G_MyClass = ""
-        KSPWrite_Logging(G_MyLOGLevelNow, 2, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
+        KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
         Resume Exit_Header
 
     End Function
@@ -855,7 +855,7 @@ Exit_Header:
 Err_Header:
         G_MyFunction = System.Reflection.MethodInfo.GetCurrentMethod.Name
         G_MyClass = ""
-        KSPWrite_Logging(G_MyLOGLevelNow, 2, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
+        KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "Error:" & G_MyClass & "_" & G_MyFunction & ":" & Err.Description)
         Resume Exit_Header
 
     End Function

@@ -600,8 +600,8 @@ Module ModVelmeLinProtocol
 
                 If G_Debug > 0 Then
                     Dim respLen As Integer = G_RxData.Length
-                    KSPWrite_Logging(G_MyLOGLevelNow, 4, "G_RxData(E101HCnn)[" & G_RxData & "]" & "AllLen=" & respLen.ToString)
-                    KSPWrite_Logging(G_MyLOGLevelNow, 4, "G_YOUBICTLDATA()[" & G_YOUBICTLDATA(nKokiPage) & "]" & "PageNo=" & nKokiPage.ToString)
+                    KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.DebugLog, "G_RxData(E101HCnn)[" & G_RxData & "]" & "AllLen=" & respLen.ToString)
+                    KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.DebugLog, "G_YOUBICTLDATA()[" & G_YOUBICTLDATA(nKokiPage) & "]" & "PageNo=" & nKokiPage.ToString)
                 End If
                 nRet = 0
 
@@ -614,8 +614,8 @@ Module ModVelmeLinProtocol
 
                 If G_Debug > 0 Then
                     Dim respLen As Integer = G_RxData.Length
-                    KSPWrite_Logging(G_MyLOGLevelNow, 4, "G_RxData(E101HSnn)[" & G_RxData & "]" & "AllLen=" & respLen.ToString)
-                    KSPWrite_Logging(G_MyLOGLevelNow, 4, "G_YOUBICTLEXE()[" & G_YOUBICTLEXE(nChNo) & "]" & "CHNo=" & nChNo.ToString)
+                    KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.DebugLog, "G_RxData(E101HSnn)[" & G_RxData & "]" & "AllLen=" & respLen.ToString)
+                    KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.DebugLog, "G_YOUBICTLEXE()[" & G_YOUBICTLEXE(nChNo) & "]" & "CHNo=" & nChNo.ToString)
                 End If
                 nRet = 0
 
@@ -1351,7 +1351,7 @@ Module ModVelmeLinProtocol
             If G_DMDataCount < G_DMDataMax Then G_DMDataCount += 1
             G_DMData(G_DMDataCount) = T
         Catch ex As Exception
-            KSPWrite_Logging(G_MyLOGLevelNow, 2, "ERR:ModVelmeLinProtocol.DoSetDMData_ForGraphDisp:" & ex.Message)
+            KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "ERR:ModVelmeLinProtocol.DoSetDMData_ForGraphDisp:" & ex.Message)
 
         End Try
 

@@ -749,7 +749,7 @@ Public Class frmMain
             Loop
         Catch ex As Exception
 
-            KSPWrite_Logging(G_MyLOGLevelNow, 2, "frmVelmeLinCom:txtEvent1_TextChanged:例外エラー:" & ex.Message)
+            KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "frmVelmeLinCom:txtEvent1_TextChanged:例外エラー:" & ex.Message)
 
             DoDispData("ERR[" & ex.Message & "]")
         End Try
@@ -843,7 +843,7 @@ Public Class frmMain
 
         Catch ex As Exception
 
-            KSPWrite_Logging(G_MyLOGLevelNow, 2, "frmMain:tmrTCP_Tick:例外エラー:" & Err.Description)
+            KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "frmMain:tmrTCP_Tick:例外エラー:" & Err.Description)
             DoDispData("ERR[" & Err.Description & "]")
 
         End Try
@@ -875,7 +875,7 @@ Public Class frmMain
 
         Catch ex As Exception
 
-            KSPWrite_Logging(G_MyLOGLevelNow, 2, "frmMain:TCPListen_Send1_ByteByHex):例外エラー:" & Err.Description)
+            KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "frmMain:TCPListen_Send1_ByteByHex):例外エラー:" & Err.Description)
             DoDispData("ERR[" & Err.Description & "]")
 
         End Try
@@ -900,7 +900,7 @@ Public Class frmMain
 
         Catch ex As Exception
 
-            KSPWrite_Logging(G_MyLOGLevelNow, 2, "TCPListen_Send1:例外エラー:" & Err.Description)
+            KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "TCPListen_Send1:例外エラー:" & Err.Description)
             DoDispData("ERR[" & Err.Description & "]")
 
         End Try
@@ -927,7 +927,7 @@ Public Class frmMain
         Catch ex As Exception
 
             Loc_TcpListenerOpenFlag1 = 0
-            KSPWrite_Logging(G_MyLOGLevelNow, 2, "frmMain:TCPListen_Open1:例外エラー:" & Err.Description)
+            KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "frmMain:TCPListen_Open1:例外エラー:" & Err.Description)
             DoDispData("ERR[" & Err.Description & "]")
 
         End Try
@@ -1221,7 +1221,7 @@ Public Class frmMain
 
             MsgBox(ex.Message)
 
-            KSPWrite_Logging(G_MyLOGLevelNow, 2, "ERR:frmVelmeLinCom.DoTCP_DataReceive:" & ex.Message)
+            KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "ERR:frmVelmeLinCom.DoTCP_DataReceive:" & ex.Message)
 
         End Try
 
@@ -1276,7 +1276,7 @@ Public Class frmMain
             DoTCPClose()
             MsgBox(ex.Message)
 
-            KSPWrite_Logging(G_MyLOGLevelNow, 2, "ERR:frmVelmeLinCom.DoSendTCP:" & ex.Message)
+            KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ErrLog, "ERR:frmVelmeLinCom.DoSendTCP:" & ex.Message)
 
             intRet = -1
 
@@ -1338,7 +1338,7 @@ Public Class frmMain
 
         strMsg = DoCnvData2Disp(sMsg1)
 
-        KSPWrite_Logging(G_MyLOGLevelNow, 3, strMsg)
+        KSPWrite_Logging(G_MyLOGLevelNow, GT_wLog.ComLog, strMsg)
 
         '5000件でクリア
         If (ListBox1.Items.Count > 5000) Then
