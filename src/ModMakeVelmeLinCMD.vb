@@ -21,14 +21,10 @@ Module ModMakeVelmeLinCMD
     ''' holds at most 100 entries. DSP, DSP2 and VAL share one index, so entry i is the same setting
     ''' in all three.
     ''' </summary>
-    Public G_CNTbl_DSP(100) As String
-    Public G_CNTbl_DSP2(100) As String
-    Public G_CNTbl_VAL(100) As Integer
+    Public G_CNTbl_DSP(GC_CNTABL_CNTMAX) As String
+    Public G_CNTbl_DSP2(GC_CNTABL_CNTMAX) As String
+    Public G_CNTbl_VAL(GC_CNTABL_CNTMAX) As Integer
     Public G_CNTbl_ItemCnt As Integer = 0
-    ''' <summary>
-    ''' DoMakeCMD_DMM and DoMakeCMD_DMD also use this value as the modulus that folds a year into
-    ''' two digits. Changing the table size changes that folding too.
-    ''' </summary>
     Public Const GC_CNTABL_CNTMAX As Integer = 100
 
     Public Function DoMakeCMD_E101RT(ByVal intPageNo As Integer) As String
@@ -87,7 +83,7 @@ Module ModMakeVelmeLinCMD
             intYY = (intYear - 2000)
             intYYYY = intYear
         Else
-            intYY = intYear Mod GC_CNTABL_CNTMAX
+            intYY = intYear Mod 100
             intYYYY = 2000 + intYY
         End If
 
@@ -126,7 +122,7 @@ Module ModMakeVelmeLinCMD
             intYYYY = intYear
 
         Else
-            intYY = intYear Mod GC_CNTABL_CNTMAX
+            intYY = intYear Mod 100
             intYYYY = 2000 + intYY
 
         End If

@@ -332,9 +332,9 @@ Module ModVelmeLinProtocol
     Public G_KoKiTotal As Double = 0
     Public G_KoKiTotal1 As Double = 0
     Public G_strMode_Page As String = ""
-    Public G_Mode_DaT(8) As String
-    Public G_Koki_Pwr(8) As Double
-    Public G_KokiSts(90) As Integer
+    Public G_Mode_DaT(GC_KokiPageMax) As String
+    Public G_Koki_Pwr(GC_KokiPageMax) As Double
+    Public G_KokiSts(GC_KOKISts_MAXCNT) As Integer
     Public G_VelmeLinConnectFlag As Integer = 0
     Public G_SendRoutineEnableFlag As Integer = 1
     Public G_Recv_TimeOut_Cnt As Integer = 80
@@ -354,7 +354,7 @@ Module ModVelmeLinProtocol
         InitVelmeLinProtocolDefault()
 
         Dim ip As Integer
-        For ip = 0 To 8
+        For ip = 0 To GC_KokiPageMax
             G_Mode_DaT(ip) = ""
             G_Koki_Pwr(ip) = 0
         Next
@@ -562,41 +562,41 @@ Module ModVelmeLinProtocol
             Case "AC"
                 If G_RxData.Length < 72 Then Return nRet
                 nPageNo = Val(G_RxData.Substring(6, 2))
-                If nPageNo < 1 Or nPageNo > 12 Then Return nRet
-                G_KEIHOUCTLPERCENT(nPageNo) = G_RxData.Substring(8, 64)
+                If nPageNo < 1 Or nPageNo > GC_KEIHOUCTLPERCENT_PAGECNT Then Return nRet
+                G_KEIHOUCTLPERCENT(nPageNo) = G_RxData.Substring(8, GC_KEIHOUCTLPERCENT_LENPERPAGE)
                 nRet = 0
 
             Case "AG"
                 If G_RxData.Length < 56 Then Return nRet
                 nPageNo = Val(G_RxData.Substring(6, 2))
-                If nPageNo < 1 Or nPageNo > 10 Then Return nRet
+                If nPageNo < 1 Or nPageNo > GC_JUNJOCTL_PAGECNT Then Return nRet
                 ' All 48 payload characters must be "0" or "1". One other character rejects the
                 ' frame and nothing is stored.
-                For i = 1 To 48
+                For i = 1 To GC_JUNJOCTL_DANKAILEN
                     If G_RxData.Substring(8 + i - 1, 1) = "0" Or G_RxData.Substring(8 + i - 1, 1) = "1" Then
                     Else
                         Return nRet
                     End If
                 Next
-                G_JUNJOCTL(nPageNo) = G_RxData.Substring(8, 48)
+                G_JUNJOCTL(nPageNo) = G_RxData.Substring(8, GC_JUNJOCTL_DANKAILEN)
 
                 nRet = 0
 
             Case "CN"
                 If G_RxData.Length < 72 Then Return nRet
                 nKisetuCH = Val(G_RxData.Substring(6, 2))
-                If nKisetuCH < 1 Or nKisetuCH > 99 Then Return nRet
+                If nKisetuCH < 1 Or nKisetuCH > GC_ALLCH_MAX Then Return nRet
                 skip = G_RxData.Length
                 ' CN and SN write the same array. CN stores 64 characters and SN 32, so the last
                 ' frame received sets that slot's length.
-                G_KISETUBETUCTL(nKisetuCH) = G_RxData.Substring(8, 64)
+                G_KISETUBETUCTL(nKisetuCH) = G_RxData.Substring(8, GC_KISETUBETUCTL_LENPERCH)
                 nRet = 0
 
             Case "HC"
                 If G_RxData.Length < 56 Then Return nRet
                 nKokiPage = Val(G_RxData.Substring(6, 2))
-                If nKokiPage < 1 Or nKokiPage > 12 Then Return nRet
-                G_YOUBICTLDATA(nKokiPage) = G_RxData.Substring(8, 48)
+                If nKokiPage < 1 Or nKokiPage > GC_YOUBICTLDATA_PAGECNT Then Return nRet
+                G_YOUBICTLDATA(nKokiPage) = G_RxData.Substring(8, GC_YOUBICTLDATA_LENPERPAGE)
 
                 If G_Debug > 0 Then
                     Dim respLen As Integer = G_RxData.Length
@@ -610,7 +610,7 @@ Module ModVelmeLinProtocol
                 nChNo = Val(G_RxData.Substring(6, 2))
                 ' The upper bound follows G_NumKOKI rather than a fixed number.
                 If nChNo < 1 Or nChNo > G_NumKOKI Then Return nRet
-                G_YOUBICTLEXE(nChNo) = G_RxData.Substring(8, 7)
+                G_YOUBICTLEXE(nChNo) = G_RxData.Substring(8, GC_YOUBICTLEXE_NUMPERCH)
 
                 If G_Debug > 0 Then
                     Dim respLen As Integer = G_RxData.Length
@@ -622,29 +622,29 @@ Module ModVelmeLinProtocol
             Case "ON"
                 If G_RxData.Length < 16 Then Return nRet
                 nKisetuCH = Val(G_RxData.Substring(6, 2))
-                If nKisetuCH < 1 Or nKisetuCH > 10 Then Return nRet
+                If nKisetuCH < 1 Or nKisetuCH > GC_KUUCHOUKICTL_PAGECNT Then Return nRet
                 ' All 8 characters must be "0" or "1", or nothing is stored.
-                For i = 1 To 8
+                For i = 1 To GC_KUUCHOUKICTL_LENPERPAGE
                     If G_RxData.Substring(8 + i - 1, 1) = "0" Or G_RxData.Substring(8 + i - 1, 1) = "1" Then
                     Else
                         Return nRet
                     End If
                 Next
-                G_KUUCHOUKICTL(nKisetuCH) = G_RxData.Substring(8, 8)
+                G_KUUCHOUKICTL(nKisetuCH) = G_RxData.Substring(8, GC_KUUCHOUKICTL_LENPERPAGE)
                 nRet = 0
 
             Case "SN"
                 If G_RxData.Length < 40 Then Return nRet
                 nKisetuCH = Val(G_RxData.Substring(6, 2))
-                If nKisetuCH < 1 Or nKisetuCH > 99 Then Return nRet
-                G_KISETUBETUCTL(nKisetuCH) = G_RxData.Substring(8, 32)
+                If nKisetuCH < 1 Or nKisetuCH > GC_ALLCH_MAX Then Return nRet
+                G_KISETUBETUCTL(nKisetuCH) = G_RxData.Substring(8, GC_KISETUTAI_LENPERCH)
                 nRet = 0
 
             Case "ZN"
                 If G_RxData.Length < 136 Then Return nRet
                 nKisetuCH = Val(G_RxData.Substring(6, 2))
-                If nKisetuCH < 1 Or nKisetuCH > 99 Then Return nRet
-                G_KISETUJIKANTAI(nKisetuCH) = G_RxData.Substring(8, 128)
+                If nKisetuCH < 1 Or nKisetuCH > GC_ALLCH_MAX Then Return nRet
+                G_KISETUJIKANTAI(nKisetuCH) = G_RxData.Substring(8, GC_KISETUJIKANTAI_LENPERCH)
                 nRet = 0
 
             Case Else
@@ -796,7 +796,7 @@ Module ModVelmeLinProtocol
             If nCHNo < 1 Or nCHNo > G_NumKOKI Then
             Else
                 ' Two "0" characters are appended, so each stored entry is 36 characters.
-                G_KOKISet(nCHNo) = G_RxData.Substring(4, 34) & "00"
+                G_KOKISet(nCHNo) = G_RxData.Substring(4, GC_KOKISET_LENPERCH_CORE) & "00"
                 nRet = 0
 
             End If

@@ -314,8 +314,7 @@ Public Class frmMain
         strCmd = ModMakeVelmeLinCMD.DoMakeCMD_RM(intMonth, intDate)
         Dim intRes As Integer
         intRes = MsgBox("子機直接接続によるデータ取得です。よろしいですか。", MsgBoxStyle.OkCancel, "データ取得")
-        ' MsgBox returns 1 for OK, so only OK sends the command.
-        If intRes = 1 Then
+        If intRes = MsgBoxResult.Ok Then
             DoSendBeOneCommandFF(strCmd)
         End If
 
