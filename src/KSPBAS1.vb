@@ -1486,8 +1486,6 @@ L1:
     ''' </summary>
     Public Function KSPRetWeek(ByVal intYYYY As Integer, ByVal intMM As Integer, intDD As Integer) As Integer
         Dim mydate As New Date(intYYYY, intMM, intDD, 12, 30, 30)
-        Dim aaa As System.DayOfWeek
-        aaa = mydate.DayOfWeek
         Return DirectCast(mydate.DayOfWeek, Integer)
     End Function
     Public Sub KSPDoSendkeys()

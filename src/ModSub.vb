@@ -599,7 +599,7 @@ Err_Header:
 
     '----------------------------------------------------------------
     '   指定ドライブの容量取得
-    '   【復帰値】 ルートディレクトリの空き容量
+    '   【復帰値】 ドライブの全容量
     '---------------------------------------------------------------- 
     Public Function DoGetDriveInfoYouryo(ByVal sDrive As System.IO.DriveInfo) As Long
         On Error GoTo Err_Header

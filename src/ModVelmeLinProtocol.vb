@@ -467,9 +467,8 @@ Module ModVelmeLinProtocol
     ''' </summary>
     Public Sub DoAnalyzeRcv1Proc(ByVal bytRCV1 As Byte)
         Dim ret As Integer = -1
-        Dim strDD As String
-        Dim strPhase As Integer = G_ProtocolResult.DoGetAnalyzePhaseNo()
-        If strPhase = 1 Then
+        Dim nPhase As Integer = G_ProtocolResult.DoGetAnalyzePhaseNo()
+        If nPhase = 1 Then
             If bytRCV1 <> G_ETX Then
                 G_RxData += Chr(bytRCV1)
             Else
@@ -529,8 +528,7 @@ Module ModVelmeLinProtocol
         Else
             If bytRCV1 = G_STX Then
                 G_RxData = ""
-                Dim strP As Integer = 1
-                G_ProtocolResult.DoSetAnalyzePhaseNo(strP)
+                G_ProtocolResult.DoSetAnalyzePhaseNo(1)
             End If
         End If
         Exit Sub
@@ -1215,26 +1213,26 @@ Module ModVelmeLinProtocol
     End Function
 
     ''' <summary>
-    ''' intHH holds the minute and intSS the second. The result is the time left to the next :00 or
-    ''' :30. At mm:ss 12:45 it gives 47 - 30 = 17 minutes and 60 - 45 = 15 seconds, i.e. 17:15. At
-    ''' 45:00 the 60 seconds carry, giving 15:00.
+    ''' The result is the time left to the next :00 or :30 of the hour. At mm:ss 12:45 it gives
+    ''' 47 - 30 = 17 minutes and 60 - 45 = 15 seconds, i.e. 17:15. At 45:00 the 60 seconds carry,
+    ''' giving 15:00.
     ''' </summary>
     Private Function DoGetZanTime(ByVal T As T_DmWath) As String
-        Dim intHH As Integer
+        Dim intMM As Integer
         Dim intSS As Integer
         Dim sTiz As String = ""
-        intHH = Val(T.strTMM)
+        intMM = Val(T.strTMM)
         intSS = Val(T.strTSS)
-        Dim nZanHH As Integer = 0
         Dim nZanMM As Integer = 0
-        nZanHH = (59 - intHH)
-        If nZanHH >= 30 Then nZanHH = nZanHH - 30
-        nZanMM = (60 - intSS)
-        If nZanMM = 60 Then
-            nZanHH = nZanHH + 1
-            nZanMM = 0
+        Dim nZanSS As Integer = 0
+        nZanMM = (59 - intMM)
+        If nZanMM >= 30 Then nZanMM = nZanMM - 30
+        nZanSS = (60 - intSS)
+        If nZanSS = 60 Then
+            nZanMM = nZanMM + 1
+            nZanSS = 0
         End If
-        sTiz = nZanHH.ToString + "分" & nZanMM.ToString("00") & "秒"
+        sTiz = nZanMM.ToString + "分" & nZanSS.ToString("00") & "秒"
         Return sTiz
     End Function
     Private Function DoGetDousa(ByVal T As T_DmWath) As String

@@ -99,11 +99,11 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub frmVelmeLinCom_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+    Private Sub frmMain_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
 
     End Sub
 
-    Private Sub frmVelmeLinCom_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         G_MyPath = KSPMyAppDir()
 
@@ -144,7 +144,7 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub frmVelmeLinCom_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles MyBase.FormClosed
+    Private Sub frmMain_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles MyBase.FormClosed
 
         If (GC_TCP) Then
             ' TCP is closed only if it was opened. DoRSClose checks IsOpen itself.
