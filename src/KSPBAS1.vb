@@ -145,17 +145,10 @@ Friend Module KSPBAS1
         Return iDayInMonth
     End Function
     Public Function KSPMakeFullpath_ForCheckInput(ByVal sFileName As String) As String
-        Dim intFlag As Integer
-        intFlag = 0
-
-        Return KSPMakeFullpath_Check1(sFileName, intFlag)
+        Return KSPMakeFullpath_Check1(sFileName, 0)
     End Function
     Public Function KSPMakeFullpath(ByVal sFileName As String) As String
-
-        Dim intFlag As Integer
-        intFlag = 1
-
-        Return KSPMakeFullpath_Check1(sFileName, intFlag)
+        Return KSPMakeFullpath_Check1(sFileName, 1)
     End Function
     ''' <summary>
     ''' intFlag 0 leaves a bare relative name as it is, and any other value prefixes it with the
@@ -1131,18 +1124,15 @@ Friend Module KSPBAS1
         On Error GoTo L1
 
         Dim wk2 As New System.Text.StringBuilder(256)
-        Dim wk As String = iDef
 
         iRet = GetPrivateProfileString(iSec, iKey, "", wk2, Convert.ToUInt32(wk2.Capacity), iniFllPath)
         iTmp = wk2.ToString()
         If (iTmp = "") Then
-            iRet = WritePrivateProfileString(iSec, iKey, wk, iniFllPath)
-            iTmp = wk
+            iRet = WritePrivateProfileString(iSec, iKey, iDef, iniFllPath)
+            iTmp = iDef
 
         End If
-        Dim wk3 As String
-        wk3 = iTmp
-        KSPDoGetIniString = Trim(wk3)
+        KSPDoGetIniString = Trim(iTmp)
 L0:
         On Error GoTo 0
         Exit Function
@@ -1160,14 +1150,11 @@ L1:
         On Error GoTo L1
 
         Dim wk2 As New System.Text.StringBuilder(256)
-        Dim wk As String = iDef
 
-        iRet = GetPrivateProfileString(iSec, iKey, wk, wk2, Convert.ToUInt32(wk2.Capacity), iniFllPath)
+        iRet = GetPrivateProfileString(iSec, iKey, iDef, wk2, Convert.ToUInt32(wk2.Capacity), iniFllPath)
         iTmp = wk2.ToString()
 
-        Dim wk3 As String
-        wk3 = iTmp
-        KSPDoGetIniString2 = Trim(wk3)
+        KSPDoGetIniString2 = Trim(iTmp)
 L0:
         On Error GoTo 0
         Exit Function
@@ -1183,8 +1170,7 @@ L1:
     Public Sub KSPDoSetIniString(ByVal iSec As String, ByVal iKey As String, ByVal iStr As String, ByVal iniFllPath As String)
         Dim iRet As Integer
         On Error GoTo L1
-        Dim wk As String = iStr
-        iRet = WritePrivateProfileString(iSec, iKey, wk, iniFllPath)
+        iRet = WritePrivateProfileString(iSec, iKey, iStr, iniFllPath)
 L0:
         On Error GoTo 0
         Exit Sub

@@ -155,10 +155,8 @@ Module Logging
             Exit Sub
         End If
 
-        Dim Mycont As Boolean = False
-
         ' Append is False, so an existing file is overwritten rather than extended.
-        Dim wwrite As New IO.StreamWriter(sLogIniFullPath, Mycont, System.Text.Encoding.GetEncoding("shift_jis"))
+        Dim wwrite As New IO.StreamWriter(sLogIniFullPath, False, System.Text.Encoding.GetEncoding("shift_jis"))
 
         Dim wcnt As Integer
         For wcnt = 0 To sLogIni.Length - 1
@@ -482,15 +480,13 @@ exJmp:
     '</Summary>
     Public Function DoGetEventLogFName() As String
         Dim EventLogFName As String = ""
-        Dim eidx As Integer
         ' An empty string is returned when slot 5 has no FileName.
         Const C_MyID As Integer = GT_wLog.EventLog
 
-        eidx = C_MyID
-        If AdmLogs(eidx).FileName = "" Then
+        If AdmLogs(C_MyID).FileName = "" Then
             Return EventLogFName
         End If
-        EventLogFName = My.Application.Info.DirectoryPath & "\" & Loc_MyName & "_" & AdmLogs(eidx).FileName & "-" & AdmLogs(eidx).NowGeneration & ".log"
+        EventLogFName = My.Application.Info.DirectoryPath & "\" & Loc_MyName & "_" & AdmLogs(C_MyID).FileName & "-" & AdmLogs(C_MyID).NowGeneration & ".log"
         Return EventLogFName
     End Function
 

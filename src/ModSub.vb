@@ -679,7 +679,6 @@ Err_Header:
     Public Function DoCheckZanryo12(ByVal iDrive1 As String, ByVal iDrive2 As String) As Long
         Dim lRet As Long
         lRet = 0
-        Dim lRes As Long
         Dim objDrv1 As T_DriveInfo
         Dim objDrv2 As T_DriveInfo
         Dim lSab As Long
@@ -689,12 +688,10 @@ Err_Header:
 
         lSab = objDrv1.ZanRyo - objDrv2.ZanRyo
         If (Math.Abs(lSab) > gc_Sabun) Then
-            lRes = 0
+            lRet = 0
         Else
-            lRes = 1
+            lRet = 1
         End If
-
-        lRet = lRes
 
 Exit_Header:
         DoCheckZanryo12 = lRet

@@ -885,9 +885,7 @@ Module ModVelmeLinProtocol
 
         End Select
 
-        Dim strHead2_2 As String
-        strHead2_2 = strHead2
-        Select Case strHead2_2
+        Select Case strHead2
             'RLn
             Case "RL"
                 Return strHead2
@@ -915,10 +913,7 @@ Module ModVelmeLinProtocol
         End Select
 
 
-        Dim strHead1_2 As String
-        strHead1_2 = strHead1
-
-        Select Case strHead1_2
+        Select Case strHead1
             Case "F"
                 Return strHead1
             Case "M"

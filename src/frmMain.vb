@@ -95,7 +95,7 @@ Public Class frmMain
 
         ' The current value, 11, is the default when the key is missing. Val turns non-numeric
         ' text into 0.
-        Loc_TestMode = Convert.ToInt32(Val(KSPDoGetIniString2(strDoapp, "MODE", Loc_TestMode.ToString(), strIniFile)))
+        Loc_TestMode = Val(KSPDoGetIniString2(strDoapp, "MODE", Loc_TestMode.ToString(), strIniFile))
 
     End Sub
 
@@ -245,8 +245,8 @@ Public Class frmMain
 
         ' Val reads leading digits and gives 0 for non-numeric text, e.g. "01" gives 1 and ""
         ' gives 0.
-        intYear = Convert.ToInt32(Val(Me.txtYear.Text.Trim()))
-        intMonth = Convert.ToInt32(Val(Me.txtMonth.Text.Trim()))
+        intYear = Val(Me.txtYear.Text.Trim())
+        intMonth = Val(Me.txtMonth.Text.Trim())
 
         strCmd = ModMakeVelmeLinCMD.DoMakeCMD_DMM(intYear, intMonth)
         DoSendBeOneCommand(strCmd)
@@ -260,9 +260,9 @@ Public Class frmMain
 
         Dim strCmd As String
 
-        intYear = Convert.ToInt32(Val(Me.txtYear.Text.Trim()))
-        intMonth = Convert.ToInt32(Val(Me.txtMonth.Text.Trim()))
-        intDate = Convert.ToInt32(Val(Me.txtDate.Text.Trim()))
+        intYear = Val(Me.txtYear.Text.Trim())
+        intMonth = Val(Me.txtMonth.Text.Trim())
+        intDate = Val(Me.txtDate.Text.Trim())
 
         strCmd = ModMakeVelmeLinCMD.DoMakeCMD_DMD(intYear, intMonth, intDate)
         DoSendBeOneCommand(strCmd)
@@ -293,9 +293,9 @@ Public Class frmMain
         Dim intChno As Integer
         Dim strCmd As String
 
-        intMonth = Convert.ToInt32(Val(Me.txtMonth.Text))
-        intDate = Convert.ToInt32(Val(Me.txtDate.Text))
-        intChno = Convert.ToInt32(Val(Me.txtCHNO.Text))
+        intMonth = Val(Me.txtMonth.Text)
+        intDate = Val(Me.txtDate.Text)
+        intChno = Val(Me.txtCHNO.Text)
 
         strCmd = ModMakeVelmeLinCMD.DoMakeCMD_GL(intMonth, intDate, intChno)
         DoSendBeOneCommandFF(strCmd)
@@ -308,8 +308,8 @@ Public Class frmMain
         Dim intDate As Integer
         Dim strCmd As String
 
-        intMonth = Convert.ToInt32(Val(Me.txtMonth.Text))
-        intDate = Convert.ToInt32(Val(Me.txtDate.Text))
+        intMonth = Val(Me.txtMonth.Text)
+        intDate = Val(Me.txtDate.Text)
 
         strCmd = ModMakeVelmeLinCMD.DoMakeCMD_RM(intMonth, intDate)
         Dim intRes As Integer
@@ -327,10 +327,10 @@ Public Class frmMain
         Dim intYear As Integer
         Dim strCmd As String
 
-        intYear = Convert.ToInt32(Val(Me.txtYear.Text))
-        intMonth = Convert.ToInt32(Val(Me.txtMonth.Text))
-        intDate = Convert.ToInt32(Val(Me.txtDate.Text))
-        intChno = Convert.ToInt32(Val(Me.txtCHNO.Text))
+        intYear = Val(Me.txtYear.Text)
+        intMonth = Val(Me.txtMonth.Text)
+        intDate = Val(Me.txtDate.Text)
+        intChno = Val(Me.txtCHNO.Text)
         strCmd = ModMakeVelmeLinCMD.DoMakeTLCommand(intChno, intYear, intMonth, intDate)
         DoSendBeOneCommand(strCmd)
     End Sub
@@ -342,10 +342,10 @@ Public Class frmMain
         Dim intYear As Integer
         Dim strCmd As String
 
-        intYear = Convert.ToInt32(Val(Me.txtYear.Text))
-        intMonth = Convert.ToInt32(Val(Me.txtMonth.Text))
-        intDate = Convert.ToInt32(Val(Me.txtDate.Text))
-        intChno = Convert.ToInt32(Val(Me.txtCHNO.Text))
+        intYear = Val(Me.txtYear.Text)
+        intMonth = Val(Me.txtMonth.Text)
+        intDate = Val(Me.txtDate.Text)
+        intChno = Val(Me.txtCHNO.Text)
         strCmd = ModMakeVelmeLinCMD.DoMakeTLCommand1M(intChno, intYear, intMonth, intDate)
         DoSendBeOneCommand(strCmd)
     End Sub
@@ -409,7 +409,7 @@ Public Class frmMain
     Private Sub cmdAGR_Click(sender As System.Object, e As System.EventArgs) Handles cmdAGR.Click
         Dim intChno As Integer
         Dim strCmd As String
-        intChno = Convert.ToInt32(Val(Me.txtCHNO.Text))
+        intChno = Val(Me.txtCHNO.Text)
 
         strCmd = ModMakeVelmeLinCMD.DoMakeCMD_AGR(intChno)
         DoSendBeOneCommand(strCmd)
@@ -428,7 +428,7 @@ Public Class frmMain
         Dim strCmd As String
         Dim strData As String
 
-        intChno = Convert.ToInt32(Val(Me.txtCHNO.Text))
+        intChno = Val(Me.txtCHNO.Text)
 
 
         '6か月分　２時間刻み
@@ -483,7 +483,7 @@ Public Class frmMain
         Dim intChno As Integer
         Dim strCmd As String
 
-        intChno = Convert.ToInt32(Val(Me.txtCHNO.Text))
+        intChno = Val(Me.txtCHNO.Text)
 
         strCmd = ModMakeVelmeLinCMD.DoMakeCMD_SNR(intChno)
         DoSendBeOneCommand(strCmd)
@@ -494,7 +494,7 @@ Public Class frmMain
         Dim intChno As Integer
         Dim strCmd As String
 
-        intChno = Convert.ToInt32(Val(Me.txtCHNO.Text))
+        intChno = Val(Me.txtCHNO.Text)
 
         strCmd = ModMakeVelmeLinCMD.DoMakeCMD_ZNR(intChno)
         DoSendBeOneCommand(strCmd)
@@ -505,7 +505,7 @@ Public Class frmMain
         Dim intChno As Integer
         Dim strCmd As String
 
-        intChno = Convert.ToInt32(Val(Me.txtCHNO.Text))
+        intChno = Val(Me.txtCHNO.Text)
 
         strCmd = ModMakeVelmeLinCMD.DoMakeCMD_CNR(intChno)
         DoSendBeOneCommand(strCmd)
@@ -518,7 +518,7 @@ Public Class frmMain
         Dim strCmd As String
         Dim strData As String
 
-        intChno = Convert.ToInt32(Val(Me.txtCHNO.Text))
+        intChno = Val(Me.txtCHNO.Text)
         strData = ""
         ' Four 8-digit blocks, 32 characters in all.
         strData += "01011231"
@@ -535,7 +535,7 @@ Public Class frmMain
         Dim strCmd As String
         Dim strData As String
 
-        intChno = Convert.ToInt32(Val(Me.txtCHNO.Text))
+        intChno = Val(Me.txtCHNO.Text)
         strData = ""
         Dim i As Integer
         ' Four rounds of four 8-digit blocks give 128 characters.
@@ -555,7 +555,7 @@ Public Class frmMain
         Dim intChno As Integer
         Dim strCmd As String
 
-        intChno = Convert.ToInt32(Val(Me.txtCHNO.Text))
+        intChno = Val(Me.txtCHNO.Text)
 
         ' The data is 64 "0" characters.
         strCmd = ModMakeVelmeLinCMD.DoMakeCMD_CNW(intChno, "0000000000000000000000000000000000000000000000000000000000000000")
@@ -567,7 +567,7 @@ Public Class frmMain
         Dim intChno As Integer
         Dim strCmd As String
 
-        intChno = CInt(Val(Me.txtCHNO.Text))
+        intChno = Val(Me.txtCHNO.Text)
 
         strCmd = ModMakeVelmeLinCMD.DoMakeCMD_RT(intChno)
         DoSendBeOneCommand(strCmd)
