@@ -72,7 +72,7 @@ Module VelmeLin
         If (Rxmode_1 = 0) Then
 
             '----------------------------------------
-            If ((varBuffer = Chr(2))) Then
+            If ((varBuffer = G_STX_CHAR)) Then
                 strRxData = ""
                 Rxmode_1 = 1
                 Rx_Cntr = 0
@@ -80,7 +80,7 @@ Module VelmeLin
 
             End If
 
-        ElseIf (Not (varBuffer = Chr(3))) Then '>場合２　ＥＴＸでない<
+        ElseIf (Not (varBuffer = G_ETX_CHAR)) Then '>場合２　ＥＴＸでない<
 
             '-------------------
             strRxData = strRxData + varBuffer
@@ -89,7 +89,7 @@ Module VelmeLin
             ' An STX inside a frame, or more than GC_MAX_RCVSTR characters (1001 or more), drops
             ' the whole frame and returns to idle. Text after a stray STX is ignored until the
             ' next STX.
-            If ((varBuffer = Chr(2))) Or (Rx_Cntr > GC_MAX_RCVSTR) Then
+            If ((varBuffer = G_STX_CHAR)) Or (Rx_Cntr > GC_MAX_RCVSTR) Then
                 strRxData = ""
                 Rxmode_1 = 0
                 Rx_Cntr = 0
@@ -224,8 +224,8 @@ Module VelmeLin
                     ' timestamp.
                     If (Val(strMAX_DMN) > Max_Demand) Then
                         Max_Demand = Val(strMAX_DMN)
-                        strMax_Data = strLog_Year + "/" + strLog_Month + "/" + strLog_Date + Chr(9)
-                        strMax_Data = strMax_Data + strLog_Hour + ":" + strLog_Minute + Chr(9) + strMAX_DMN
+                        strMax_Data = strLog_Year + "/" + strLog_Month + "/" + strLog_Date + vbTab
+                        strMax_Data = strMax_Data + strLog_Hour + ":" + strLog_Minute + vbTab + strMAX_DMN
                     End If
 
                     ' At half past the hour, the peak is reset only at 23:30. Max_Flag blocks

@@ -208,7 +208,7 @@ Public Class frmMain
     Private Sub btnConnect_Click(sender As System.Object, e As System.EventArgs) Handles btnConnect.Click
 
 
-        'onnectのとき
+        'Connectのとき
         If (Me.cmbTCPSelect.Enabled) Then
 
             If (Me.cmbTCPSelect.SelectedIndex = 0) Then
@@ -228,7 +228,7 @@ Public Class frmMain
     End Sub
 
     Private Sub btnDisConnect_Click(sender As System.Object, e As System.EventArgs) Handles btnDisConnect.Click
-        'TCPかコンペイがnかを選ぶ
+        'TCPかRS232Cかを選ぶ
         Me.cmbTCPSelect.Enabled = True
         If (Me.cmbTCPSelect.SelectedIndex = 0) Then
             DoTCPClose()
