@@ -379,7 +379,6 @@ Module ModVelmeLinProtocol
 
     Private Sub DoDMDispDataInit()
         Dim i As Integer
-        Dim j As Integer
         ' Clears indices 0 to G_DMDataMax inclusive, i.e. 501 entries.
         For i = 0 To G_DMDataMax
             G_DMData(i).Init()
@@ -540,14 +539,9 @@ Module ModVelmeLinProtocol
         Dim sDD As String
         Dim nPageNo As Integer
         Dim skip As Integer
-        Dim nMode_Page As Integer
         Dim i As Integer
         Dim nKokiPage As Integer
         Dim nChNo As Integer
-        Dim nJunno As Integer
-        Dim nKaikanSetuProgNo As Integer
-        Dim nKikan As Integer
-        Dim nKaikan As Integer
         Dim nKisetuCH As Integer
         ' Layout is "E101", a two-letter subcommand at 4-5, a two-digit index at 6-7, and the
         ' payload from 8. Each minimum length is 8 plus the payload copied, e.g. AC needs 8 + 64 =
@@ -654,10 +648,7 @@ Module ModVelmeLinProtocol
         Dim nRet As Integer = -1
         Dim sTmp As String
         Dim nYY As Integer
-        Dim nNUM As Integer
-        Dim nDD As Integer
         Dim strTmp As String
-        Dim nMM As Integer
         If G_RxData.Length < 3 Then Return nRet
         ' Order matters. "MP" and "MDD"/"MDM" must be tested before the bare "M" branch, which
         ' takes any frame starting with M. The length check above keeps Substring(0, 3) in range.
@@ -1007,9 +998,7 @@ Module ModVelmeLinProtocol
         Dim nPageNo As Integer = 0
         Dim nChNo As Integer
         Dim kPwr1 As Double
-        Dim iPOS As Integer
         Dim j As Integer
-        Dim strStsA As String
         Dim tpower As Double
 
         ' Data too short to hold all ten blocks zeroes both totals.
