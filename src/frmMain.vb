@@ -1209,6 +1209,8 @@ Public Class frmMain
                 End If
 
                 My.Application.DoEvents()
+                ' A 切断 or 終了 run by DoEvents has closed the connection; what was read is kept.
+                If (G_TCPOpenFlag = 0) Then Exit Do
 
             Loop
 

@@ -111,6 +111,25 @@ Public Class FormJobTests
             peer.Send("junk" & STX & "D00123400150026121510300010010000" & ETX & STX & "AK" & vbTab & ETX)
             Assert.True(PumpUntil(Function() ListHas(f, "AK<9>"), 5000))
             Assert.True(ListHas(f, "D00123400150026121510300010010000"))
+            ' 切断 pressed while a receive is under way: the reply read before it is still shown,
+            ' and no error box comes up (the test's timer closes one if it does).
+            Dim bBox As Boolean = False
+            Using boxCloser As New Timer With {.Interval = 200}
+                AddHandler boxCloser.Tick, Sub()
+                                               For Each o As Form In Application.OpenForms
+                                                   If o IsNot f Then bBox = True : o.Close() : Exit For
+                                               Next
+                                           End Sub
+                boxCloser.Start()
+                peer.Send(STX & "DK" & ETX)
+                Threading.Thread.Sleep(200)
+                f.BeginInvoke(New MethodInvoker(AddressOf f.btnDisConnect.PerformClick))
+                ' What tmrTCP's tick does; the receive pumps messages, and the queued 切断 runs there.
+                f.txtEventTCP.Text = "#TCPEVENT#"
+            End Using
+            Assert.False(bBox)
+            Assert.True(PumpUntil(Function() ListHas(f, "DK"), 3000))
+            Assert.True(PumpUntil(Function() peer.Closed, 3000))
             f.Close()
         End Using
         Dim lines As String() = File.ReadAllLines(sLog)
